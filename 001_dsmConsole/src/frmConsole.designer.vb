@@ -1,5 +1,18 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmConsole
 	Inherits System.Windows.Forms.Form
+
+	'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
+	<System.Diagnostics.DebuggerNonUserCode()> _
+	Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+		If disposing AndAlso components IsNot Nothing Then
+			components.Dispose()
+		End If
+		MyBase.Dispose(disposing)
+	End Sub
+
+	'Windows フォーム デザイナーで必要です。
+	Private components As System.ComponentModel.IContainer
 
 	'メモ: 以下のプロシージャは Windows フォーム デザイナーで必要です。
 	'Windows フォーム デザイナーを使用して変更できます。  
@@ -1132,4 +1145,74 @@ Partial Class frmConsole
 		Me.PerformLayout()
 
 	End Sub
+	Friend WithEvents Menus As System.Windows.Forms.MenuStrip
+	Friend WithEvents ファイルFToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents プレビューZToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents 印刷PToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents プリンタの設定RToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents CSV出力VToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents 終了XToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ユーティリティHToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents MenuItemBusyo As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents MenuItemMember As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents MenuUserRealName As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents MenuUserList As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents マシン登録ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents MenuMachineRealName As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents MenuMachineList As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents MenuItemDelete As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents MenuItemDeleteCondition As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripMenuItem5 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents MenuItemWNo As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ヘルプHToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents DriveSensorManagementのヘルプToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripSeparator
+	Friend WithEvents バージョン情報AToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents P1 As System.Windows.Forms.Panel
+	Friend WithEvents btnReRead As System.Windows.Forms.Button
+	Friend WithEvents BtnMDwn As System.Windows.Forms.Button
+	Friend WithEvents btnMUp As System.Windows.Forms.Button
+	Friend WithEvents Label5 As System.Windows.Forms.Label
+	Friend WithEvents lbToM As System.Windows.Forms.Label
+	Friend WithEvents btnYDwn As System.Windows.Forms.Button
+	Friend WithEvents btnYUp As System.Windows.Forms.Button
+	Friend WithEvents Label4 As System.Windows.Forms.Label
+	Friend WithEvents lbToY As System.Windows.Forms.Label
+	Friend WithEvents Label1 As System.Windows.Forms.Label
+	Friend WithEvents TP1 As System.Windows.Forms.TabPage
+	Friend WithEvents PIchiran As System.Windows.Forms.Panel
+	Friend WithEvents TP2 As System.Windows.Forms.TabPage
+	Friend WithEvents PUIchiran As System.Windows.Forms.Panel
+	Friend WithEvents lblUserAssign As System.Windows.Forms.Label
+	Friend WithEvents ButtonUserAssign As System.Windows.Forms.Button
+	Friend WithEvents TP3 As System.Windows.Forms.TabPage
+	Friend WithEvents PMIchiran As System.Windows.Forms.Panel
+	Friend WithEvents lblMachineAssign As System.Windows.Forms.Label
+	Friend WithEvents ButtonMachineAssign As System.Windows.Forms.Button
+	Friend WithEvents TP4 As System.Windows.Forms.TabPage
+	Friend WithEvents POP As System.Windows.Forms.Panel
+	Friend WithEvents TP5 As System.Windows.Forms.TabPage
+	Friend WithEvents POPUIchiran As System.Windows.Forms.Panel
+	Friend WithEvents lblOPUserAssign As System.Windows.Forms.Label
+	Friend WithEvents ButtonOPUserAssign As System.Windows.Forms.Button
+	Friend WithEvents TP6 As System.Windows.Forms.TabPage
+	Friend WithEvents POPMIchiran As System.Windows.Forms.Panel
+	Friend WithEvents lblOPMachineAssign As System.Windows.Forms.Label
+	Friend WithEvents ButtonOPMachineAssign As System.Windows.Forms.Button
+	Friend WithEvents TP7 As System.Windows.Forms.TabPage
+	Friend WithEvents Plogin As System.Windows.Forms.Panel
+	Friend WithEvents TP8 As System.Windows.Forms.TabPage
+	Friend WithEvents PP As System.Windows.Forms.Panel
+	Friend WithEvents Button1 As System.Windows.Forms.Button
+	Friend WithEvents PrintDialog1 As System.Windows.Forms.PrintDialog
+	Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
+	Friend WithEvents PageSetupDialog1 As System.Windows.Forms.PageSetupDialog
+	Friend WithEvents SFD As System.Windows.Forms.SaveFileDialog
+	Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+	Friend WithEvents OFD As System.Windows.Forms.OpenFileDialog
+	Friend WithEvents Button2 As System.Windows.Forms.Button
 End Class

@@ -38,7 +38,7 @@ Partial Public Class frmConsole
     Friend WithEvents lbP As System.Windows.Forms.ListBox
 
 	'項目: メニュー
-	Private Sub 終了XToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub 終了XToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 終了XToolStripMenuItem.Click, Button1.Click
 		End
 	End Sub
 	
@@ -98,7 +98,7 @@ Partial Public Class frmConsole
 	''' Rebuilds the list on the selected tab from the database for the current period. On success
 	''' it stores that period for the tab through TermSave.
 	''' </summary>
-	Private Sub btnReRead_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub btnReRead_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReRead.Click
         Dim jSno, bbb, Wcnt As Integer
 		Dim I_Sw As Boolean
 		Dim Sno As String
@@ -152,7 +152,7 @@ Partial Public Class frmConsole
                     If UserAssignKind = 3 Then jSno = SectionInfoCnt
                     If jSno > 0 Then
                         For Wcnt = 1 To jSno
-                            If SectionInfoCnt > 0 Then
+                            If UserInfoCnt > 0 Then
 
                                 For bbb = 1 To UserInfoCnt
                                     I_Sw = False
@@ -216,8 +216,8 @@ Partial Public Class frmConsole
                     SelectSection = ""
                     jSno = 1
                     ' Same scheme as the user tab, with MSectionInfotbl as the section list and
-                    ' MachineInfoTbl as the machines. Here the inner pass is guarded by
-                    ' MachineInfoCnt.
+                    ' MachineInfoTbl as the machines. The inner pass is guarded by
+                    ' MachineInfoCnt, as the user tab's is by UserInfoCnt.
                     If MachineAssignKind = 3 Then jSno = MSectionInfoCnt
                     If jSno > 0 Then
                         For Wcnt = 1 To jSno
@@ -715,4 +715,143 @@ Partial Public Class frmConsole
 		End If
 	End Sub
 	
+	''' <summary>
+	''' Opens with the period ending in the current month, on CB1's first entry.
+	''' </summary>
+	Private Sub frmConsole_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+		Dim ReadAppSetting As New System.Configuration.AppSettingsReader
+
+		DBPath = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\DriveSensorManagement"
+		DBName = "dsmDatabase"
+		'警告表示数を取り出し
+		WarningCount = 1000
+		Try
+			WarningCount = Integer.Parse(ReadAppSetting.GetValue("WarningCount", GetType(String)).ToString)
+		Catch ex As Exception
+		End Try
+
+		'一覧は条件パネルの下、タブいっぱいに表示する
+		For Each LBox As ListBox In New ListBox() {lbIchiran, lbUIchiran, lbMIchiran, lbOP, lbOPUIchiran, lbOPMIchiran, lbLogin, lbP}
+			LBox.Size = New System.Drawing.Size(LBox.Parent.ClientSize.Width, LBox.Parent.ClientSize.Height - LBox.Top)
+		Next
+
+		DispToY = Now.Year
+		DispToM = Now.Month
+		lbToY.Text = DispToY.ToString
+		lbToM.Text = DispToM.ToString
+		CB1.SelectedIndex = 0
+		CB1Edit()
+	End Sub
+
+	Private Sub CB1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CB1.SelectedIndexChanged
+		CB1Edit()
+	End Sub
+
+	''' <summary>
+	''' The ▲▼ buttons move the "to" year or month by one; a month past 12 or before 1 moves the
+	''' year. The "from" month follows through CB1Edit.
+	''' </summary>
+	Private Sub btnToMove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnYUp.Click, btnYDwn.Click, btnMUp.Click, BtnMDwn.Click
+		Dim Months As Integer
+
+		Months = DispToY * 12 + DispToM - 1
+		If sender Is btnYUp Then Months = Months + 12
+		If sender Is btnYDwn Then Months = Months - 12
+		If sender Is btnMUp Then Months = Months + 1
+		If sender Is BtnMDwn Then Months = Months - 1
+		DispToY = Months \ 12
+		DispToM = Months Mod 12 + 1
+		lbToY.Text = DispToY.ToString
+		lbToM.Text = DispToM.ToString
+		CB1Edit()
+	End Sub
+
+	''' <summary>
+	''' Copies dr1's current AccessInfo row into AccessInfoTbl(j), a NULL column as an empty value,
+	''' and marks it with the section being read.
+	''' </summary>
+	Private Sub AccessInfoSet(ByVal j As Integer)
+		With AccessInfoTbl(j)
+			.YMD = dr1("YMD").ToString
+			.HMS = dr1("HMS").ToString
+			.YMDHMS = DrValue("YMDHMS")
+			.QQ = DrValue("QQ")
+			.L = dr1("L").ToString
+			.XXXX = dr1("XXXX").ToString
+			.N9999 = dr1("N9999").ToString
+			.FF = dr1("FF").ToString
+			.A = dr1("A").ToString
+			.S88888888 = dr1("S88888888").ToString
+			.BB = dr1("BB").ToString
+			.UU = dr1("UU").ToString
+			.MM = dr1("MM").ToString
+			.IR1 = DrValue("IR1")
+			.IR2 = DrValue("IR2")
+			.BR = DrValue("BR")
+			.DR = DrValue("DR")
+			.SR1 = dr1("SR1").ToString
+			.SR2 = dr1("SR2").ToString
+			.TargetSection = SelectSection
+		End With
+	End Sub
+
+	Private Function DrValue(ByVal Name As String) As Object
+		DrValue = dr1(Name)
+		If IsDBNull(DrValue) Then DrValue = Nothing
+	End Function
+
+	''' <summary>
+	''' Tabs 1, 2, 4 and 5 list the designated users or machines, section by section.
+	''' </summary>
+	Private Function DesignationTab(ByVal SortSw As Integer) As Boolean
+		Return SortSw = 1 Or SortSw = 2 Or SortSw = 4 Or SortSw = 5
+	End Function
+
+	''' <summary>
+	''' Orders rows 1 to AccessInfoTblCount: by section on the designation tabs, then by user where
+	''' IUSort, by machine where IMSort, then by date and time. Equal rows keep their order.
+	''' </summary>
+	Private Sub TBLSort(ByVal SortSw As Integer)
+		Dim Sorted() As AccessInfo_Str
+
+		Sorted = AccessInfoTbl.Skip(1).Take(AccessInfoTblCount) _
+			.OrderBy(Function(r) If(DesignationTab(SortSw), r.TargetSection, ""), StringComparer.Ordinal) _
+			.ThenBy(Function(r) If(IUSort, r.UU, ""), StringComparer.Ordinal) _
+			.ThenBy(Function(r) If(IMSort, r.MM, ""), StringComparer.Ordinal) _
+			.ThenBy(Function(r) r.YMDHMS).ToArray()
+		Array.Copy(Sorted, 0, AccessInfoTbl, 1, AccessInfoTblCount)
+	End Sub
+
+	''' <summary>
+	''' The list line of row j: date and time, user, machine, the operation as CBOP names it, then
+	''' A, S88888888 and BB; on the designation tabs the section comes first.
+	''' </summary>
+	Private Sub DispEdit(ByVal j As Integer, ByRef OSET As String, ByVal SortSw As Integer)
+		Dim OPName As String
+
+		With AccessInfoTbl(j)
+			Select Case .L
+				Case "W" : OPName = "DriveSensor存在せず"
+				Case "X" : OPName = "DriveSensor終了"
+				Case "Y" : OPName = "dsmWatcher終了"
+				Case "Z" : OPName = "稼動監視プログラム終了"
+				Case "U" : OPName = "dsmWatcher Uninstall"
+				Case "E", "D" : OPName = "その他"
+				Case Else
+					Select Case .FF
+						Case "LG" : OPName = "ログオン"
+						Case "LO" : OPName = "ログオフ"
+						Case "IN" : OPName = "挿入"
+						Case "OT" : OPName = "取り出し"
+						Case "AD" : OPName = "追加"
+						Case "DL" : OPName = "削除"
+						Case Else : OPName = .FF
+					End Select
+			End Select
+			OSET = Format(.YMDHMS, "yyyy/MM/dd HH:mm:ss") & "  " & .UU.PadRight(16) & "  " & .MM.PadRight(16) & "  " & _
+				OPName.PadRight(12) & "  " & .A & "  " & .S88888888 & "  " & .BB
+			If DesignationTab(SortSw) Then OSET = .TargetSection & "  " & OSET
+		End With
+	End Sub
+
 End Class

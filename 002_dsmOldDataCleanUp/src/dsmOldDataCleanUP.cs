@@ -20,7 +20,7 @@ namespace dsmOldDataCleanUp
     internal sealed class dsmOldDataCleanUP
     {
         [STAThread]
-        public static void main()
+        public static void Main()
         {
             // Exits when another process with the same name is running, so at most one instance
             // performs cleanup.

@@ -174,8 +174,9 @@ Module dsmRetriever
         '------------------------------------------------------------
         strSplit = Split(resMsg, ",")
         If strSplit.Length < 12 Then
+            Dim FieldCount As Integer = strSplit.Length
             ReDim Preserve strSplit(11)
-            For x = LogWk.Length To 11
+            For x = FieldCount To 11
                 strSplit(x) = ""
             Next
         End If

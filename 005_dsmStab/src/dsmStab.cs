@@ -104,7 +104,7 @@ namespace dsmStab
         static string EndRequestStab = "EndRequestStab";
 
         [System.STAThreadAttribute()]
-        public static void main()
+        public static void Main()
         {
 
 
