@@ -26,3 +26,8 @@ for project in 001_dsmConsole/src/dsmConsole.vbproj 002_dsmOldDataCleanUp/src/ds
   mv "$install/$name.bundle" "$install/$name.exe"
   cp "$output/$name.exe.config" "$install/"
 done
+
+# Tests: VB tests for the VB parts, C# tests for the C# parts; the windows need a display.
+dotnet build -c Release --nologo -v q tests/vb/VbTests.vbproj
+runner=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
+xvfb-run -a mono "$runner" tests/vb/bin/Release/net48/VbTests.dll -noshadow
