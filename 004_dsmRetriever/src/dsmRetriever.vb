@@ -488,7 +488,9 @@ Module dsmRetriever
         Dim SelfProcessList As Process()
         Dim iii As Process
 
-        SelfProcessList = System.Diagnostics.Process.GetProcesses()
+        'Only the processes of that name: under Mono, reading the name of a process that ended after
+        'GetProcesses throws, where GetProcessesByName passes over it.
+        SelfProcessList = System.Diagnostics.Process.GetProcessesByName(Mid(myName, 1, ExeLength - 4))
         ProcessAliveCheck = False
         For Each iii In SelfProcessList
             If iii.ProcessName = Mid(myName, 1, ExeLength - 4) Then

@@ -260,7 +260,9 @@ namespace dsmStab
         {
             System.Diagnostics.Process element;
             bool stat;
-            Process[] LocalByNameUbound = Process.GetProcesses();
+            // Only the processes of that name: under Mono, reading the name of a process that ended
+            // after GetProcesses throws, where GetProcessesByName passes over it.
+            Process[] LocalByNameUbound = Process.GetProcessesByName(Strings.Mid(myName, 1, (ExeLength - 4)));
             stat = false;
             foreach (Process currentElement in LocalByNameUbound)
             {

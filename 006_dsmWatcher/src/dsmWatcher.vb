@@ -470,7 +470,9 @@ Module dsmWatcher
     Public Function ProcessAliveCheck(ByRef myName As String, ByVal ExeLength As Integer, ByRef ProcessID As Integer) As Boolean
         Dim MyProc() As Process
         Dim vProc As Process
-        MyProc = Process.GetProcesses()
+        'Only the processes of that name: under Mono, reading the name of a process that ended after
+        'GetProcesses throws, where GetProcessesByName passes over it.
+        MyProc = Process.GetProcessesByName(Mid(myName, 1, ExeLength - 4))
         ProcessAliveCheck = False
         For Each vProc In MyProc
             If vProc.ProcessName = Mid(myName, 1, ExeLength - 4) Then

@@ -51,6 +51,8 @@ Public Module Install
                 End Try
             Next
         Next
+        'A killed program whose parent was killed too stays listed until the system reaps it.
+        Assert.True(WaitFor(Function() Not Programs.Any(AddressOf Running), 30), "a program did not end")
     End Sub
 
     ''' <summary>
@@ -136,9 +138,6 @@ Public Module Install
     Public Sub StartRetriever(Optional ByVal Port As Integer = 49200)
         Start("dsmRetriever").Dispose()
         Assert.True(WaitFor(Function() Listening(Port) And Running("dsmOldDataCleanUp"), 20), "dsmRetriever does not listen on " & Port)
-        'Under Mono, a process that ends while the server looks through the processes at its start
-        '(for dsmOldDataCleanUp) makes that look throw; the entries wait until it is done.
-        Thread.Sleep(2000)
     End Sub
 
     Public Function Listening(ByVal Port As Integer) As Boolean
