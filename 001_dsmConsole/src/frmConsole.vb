@@ -767,6 +767,47 @@ Partial Public Class frmConsole
 	End Sub
 
 	''' <summary>
+	''' ユーザ指定 / マシン指定 of the designation tabs: on OK in the designation dialog, that tab's
+	''' kind, entry and section tables, and its label, take the choice; Cancel changes nothing.
+	''' </summary>
+	Private Sub ButtonAssign_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonUserAssign.Click, ButtonMachineAssign.Click, ButtonOPUserAssign.Click, ButtonOPMachineAssign.Click
+		Using Assign As New frmAssign(sender Is ButtonMachineAssign Or sender Is ButtonOPMachineAssign)
+			If Assign.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+			With Assign
+				If sender Is ButtonUserAssign Then
+					UserAssignKind = .Kind
+					UserInfoTbl = .UserTbl
+					UserInfoCnt = .EntryCnt
+					SectionInfoTbl = .SectionTbl
+					SectionInfoCnt = .SectionCnt
+					lblUserAssign.Text = "指定種別<指定先>：" & .Choice
+				ElseIf sender Is ButtonMachineAssign Then
+					MachineAssignKind = .Kind
+					MachineInfoTbl = .MachineTbl
+					MachineInfoCnt = .EntryCnt
+					MSectionInfotbl = .SectionTbl
+					MSectionInfoCnt = .SectionCnt
+					lblMachineAssign.Text = "指定種別<指定先>：" & .Choice
+				ElseIf sender Is ButtonOPUserAssign Then
+					OPUserAssignKind = .Kind
+					OPUserInfoTbl = .UserTbl
+					OPUserInfoCnt = .EntryCnt
+					OPSectionInfoTbl = .SectionTbl
+					OPSectionInfoCnt = .SectionCnt
+					lblOPUserAssign.Text = "指定種別<指定先>：" & .Choice
+				Else
+					OPMachineAssignKind = .Kind
+					OPMachineInfoTbl = .MachineTbl
+					OPMachineInfoCnt = .EntryCnt
+					OPMSectionInfoTbl = .SectionTbl
+					OPMSectionInfoCnt = .SectionCnt
+					lblOPMachineAssign.Text = "指定種別<指定先>：" & .Choice
+				End If
+			End With
+		End Using
+	End Sub
+
+	''' <summary>
 	''' Copies dr1's current AccessInfo row into AccessInfoTbl(j), a NULL column as an empty value,
 	''' and marks it with the section being read.
 	''' </summary>

@@ -21,6 +21,12 @@ Public Class StoredEntries
                                     Entries(i, 3) & ",A,00000000,BB," & Entries(i, 4) & "," & Entries(i, 5)))
         Next
         StopAll()
+        'No screen writes SectionInfo: the sections and the users' and machines' sections are put in directly.
+        For Each Sql As String In {"INSERT INTO SectionInfo (SectionID, SectionName) VALUES (1, '総務部'), (2, '開発部')",
+                                   "UPDATE UserInfo SET SectionCode = CASE UserName WHEN 'user2' THEN 2 ELSE 1 END",
+                                   "UPDATE MachineInfo SET SectionCode = CASE MachineName WHEN 'm1' THEN 1 ELSE 2 END"}
+            Rows(Sql)
+        Next
     End Sub
 End Class
 
@@ -46,16 +52,19 @@ Public Class ConsoleTests
     End Function
 
     ''' <summary>
-    ''' Presses a button, answering the message boxes it shows in turn; gives how many it showed.
+    ''' Presses a button and answers each box or dialog it opens in turn: a DialogResult closes it
+    ''' with that result, an action works it. Gives how many it opened.
     ''' </summary>
-    Private Function Press(ByVal Name As String, ByVal ParamArray Answers() As DialogResult) As Integer
-        Dim Pending As New Queue(Of DialogResult)(Answers)
+    Private Function Press(ByVal Name As String, ByVal ParamArray Answers() As Object) As Integer
+        Dim Pending As New Queue(Of Object)(Answers)
         Dim Shown As New HashSet(Of Form)
         Using Answerer As New Timer With {.Interval = 100}
             AddHandler Answerer.Tick,
                 Sub()
                     For Each Box As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                        If Box IsNot Console AndAlso Shown.Add(Box) Then Box.DialogResult = Pending.Dequeue()
+                        If Box Is Console OrElse Not Box.Visible OrElse Not Shown.Add(Box) Then Continue For
+                        Dim Answer As Object = Pending.Dequeue()
+                        If TypeOf Answer Is DialogResult Then Box.DialogResult = CType(Answer, DialogResult) Else CType(Answer, Action(Of Form))(Box)
                     Next
                 End Sub
             Answerer.Start()
@@ -183,6 +192,105 @@ Public Class ConsoleTests
         Dim Lines() As String = List(7, 13, "lbP")
         Assert.Equal({"user2 m2", "user1 m1", "user2 m2", "user2 m1"}, UsersAndMachines(Lines))
         Assert.Equal({"稼動監視プログラム終了", "DriveSensor存在せず", "dsmWatcher終了", "DriveSensor終了"}, Lines.Select(Function(Line) Columns(Line)(4)))
+    End Sub
+
+    ''' <summary>
+    ''' Works the designation dialog: the kind (1-3), the chosen entries (kind 1) or section
+    ''' (kind 2), then OK.
+    ''' </summary>
+    Private Shared Function Choose(ByVal Kind As Integer, ByVal ParamArray Targets() As String) As Action(Of Form)
+        Return Sub(Dialog)
+                   CType(Dialog.Controls.Find("rbKind" & Kind, True)(0), RadioButton).Checked = True
+                   Dim Entries As CheckedListBox = CType(Dialog.Controls.Find("clbEntry", True)(0), CheckedListBox)
+                   For Each Target As String In Targets
+                       If Kind = 1 Then Entries.SetItemChecked(Entries.Items.IndexOf(Target), True)
+                       If Kind = 2 Then CType(Dialog.Controls.Find("lbSection", True)(0), ListBox).SelectedItem = Target
+                   Next
+                   CType(Dialog.Controls.Find("btnOK", True)(0), Button).PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>
+    ''' The section ("-" where the kind has none), user and machine of each line of a designation tab.
+    ''' </summary>
+    Private Function Designated(ByVal TabIndex As Integer, ByVal ListName As String) As String()
+        Return List(TabIndex, 13, ListName).Select(
+            Function(Line)
+                Dim Column() As String = Columns(Line)
+                Dim Section As String = If(Column(0).Contains("/"), "-", Column(0))
+                Dim User As Integer = If(Section = "-", 2, 3)
+                Return Section & " " & Column(User) & " " & Column(User + 1)
+            End Function).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub K4_ByDesignatedUsers()
+        Find(Of TabControl)("Tab").SelectedIndex = 1
+        Press("ButtonUserAssign", Choose(1, "user1", "user3"))
+        Assert.Equal({"- user3 m3", "- user1 m1", "- user3 m3", "- user1 m1", "- user1 m1", "- user1 m2", "- user3 m3", "- user3 m1"},
+                     Designated(1, "lbUIchiran"))
+
+        Press("ButtonUserAssign", Choose(2, "開発部"))
+        Assert.Equal({"開発部 user2 m2", "開発部 user2 m2", "開発部 user2 m2", "開発部 user2 m1"}, Designated(1, "lbUIchiran"))
+
+        Press("ButtonUserAssign", Choose(3))
+        Assert.Equal({"総務部 user3 m3", "総務部 user1 m1", "総務部 user3 m3", "総務部 user1 m1", "総務部 user1 m1", "総務部 user1 m2",
+                      "総務部 user3 m3", "総務部 user3 m1", "開発部 user2 m2", "開発部 user2 m2", "開発部 user2 m2", "開発部 user2 m1"},
+                     Designated(1, "lbUIchiran"))
+    End Sub
+
+    <Fact>
+    Public Sub K5_ByDesignatedMachines()
+        Find(Of TabControl)("Tab").SelectedIndex = 2
+        Press("ButtonMachineAssign", Choose(1, "m2"))
+        Assert.Equal({"- user2 m2", "- user2 m2", "- user2 m2", "- user1 m2"}, Designated(2, "lbMIchiran"))
+
+        Press("ButtonMachineAssign", Choose(2, "総務部"))
+        Assert.Equal({"総務部 user1 m1", "総務部 user1 m1", "総務部 user1 m1", "総務部 user2 m1", "総務部 user3 m1"}, Designated(2, "lbMIchiran"))
+
+        Press("ButtonMachineAssign", Choose(3))
+        Assert.Equal({"総務部 user1 m1", "総務部 user1 m1", "総務部 user1 m1", "総務部 user2 m1", "総務部 user3 m1", "開発部 user3 m3", "開発部 user2 m2",
+                      "開発部 user3 m3", "開発部 user2 m2", "開発部 user2 m2", "開発部 user1 m2", "開発部 user3 m3"}, Designated(2, "lbMIchiran"))
+        Assert.Equal("指定種別<指定先>：全部署<総務部,開発部>", Label("lblMachineAssign"))
+    End Sub
+
+    <Fact>
+    Public Sub K7_ByDesignatedUsersAndOperation()
+        Find(Of TabControl)("Tab").SelectedIndex = 4
+        Find(Of ComboBox)("CBOPU").Text = "DriveSensor終了"
+        Press("ButtonOPUserAssign", Choose(1, "user2"))
+        Assert.Equal({"- user2 m1"}, Designated(4, "lbOPUIchiran"))
+
+        Find(Of ComboBox)("CBOPU").Text = "ログオン"
+        Press("ButtonOPUserAssign", Choose(3))
+        Assert.Equal({"総務部 user1 m1"}, Designated(4, "lbOPUIchiran"))
+        Assert.Equal("指定種別<指定先>：全部署<総務部,開発部>", Label("lblOPUserAssign"))
+    End Sub
+
+    <Fact>
+    Public Sub K8_ByDesignatedMachinesAndOperation()
+        Find(Of TabControl)("Tab").SelectedIndex = 5
+        Find(Of ComboBox)("CBOPM").Text = "ログオフ"
+        Press("ButtonOPMachineAssign", Choose(2, "開発部"))
+        Assert.Equal({"開発部 user3 m3"}, Designated(5, "lbOPMIchiran"))
+
+        Find(Of ComboBox)("CBOPM").Text = "その他"
+        Press("ButtonOPMachineAssign", Choose(1, "m1"))
+        Assert.Equal({"- user3 m1"}, Designated(5, "lbOPMIchiran"))
+        Assert.Equal("指定種別<指定先>：個別指定<m1>", Label("lblOPMachineAssign"))
+    End Sub
+
+    <Fact>
+    Public Sub K11_TheDesignationIsShownAndCancelKeepsIt()
+        Find(Of TabControl)("Tab").SelectedIndex = 1
+        Press("ButtonUserAssign", Choose(1, "user1", "user3"))
+        Assert.Equal("指定種別<指定先>：個別指定<user1,user3>", Label("lblUserAssign"))
+        Press("ButtonUserAssign", Choose(2, "開発部"))
+        Assert.Equal("指定種別<指定先>：部署指定<開発部>", Label("lblUserAssign"))
+
+        Press("ButtonUserAssign", DialogResult.Cancel)
+        Assert.Equal("指定種別<指定先>：部署指定<開発部>", Label("lblUserAssign"))
+        Assert.Equal(4, Designated(1, "lbUIchiran").Length)
     End Sub
 End Class
 
