@@ -60,12 +60,14 @@ static int is_section(char *line, const char *section)
 int GetPrivateProfileStringA(const char *section, const char *key, const char *deflt,
                              char *ret, int size, const char *file)
 {
-    char *path = unix_path(file), *buf, *line, *next, *value = NULL;
+    char *path, *buf, *line, *next, *value = NULL;
     int in_section = 0, n;
-    FILE *f = fopen(path, "r");
-    free(path);
+    FILE *f;
     if (size <= 0)
         return 0;
+    path = unix_path(file);
+    f = fopen(path, "r");
+    free(path);
     if (f != NULL) {
         flock(fileno(f), LOCK_SH);
         buf = read_all(f);
