@@ -47,6 +47,20 @@ static char *read_all(FILE *f)
     return buf;
 }
 
+/* Copies the line that starts at line (trimmed to the work buffer) and gives the next one. */
+static char *copy_line(char *line, char *work, size_t size)
+{
+    char *end = strchr(line, '\n');
+    size_t n;
+    end = end ? end + 1 : line + strlen(line);
+    n = (size_t)(end - line);
+    if (n >= size)
+        n = size - 1;
+    memcpy(work, line, n);
+    work[n] = '\0';
+    return end;
+}
+
 /* Is this line "[section]"? */
 static int is_section(char *line, const char *section)
 {
@@ -72,16 +86,9 @@ int GetPrivateProfileStringA(const char *section, const char *key, const char *d
         flock(fileno(f), LOCK_SH);
         buf = read_all(f);
         fclose(f);
-        for (line = buf; line != NULL && value == NULL; line = next) {
+        for (line = buf; *line && value == NULL; line = next) {
             char work[4096], *eq;
-            next = strchr(line, '\n');
-            n = next ? (int)(next - line) : (int)strlen(line);
-            if (next)
-                next++;
-            if (n >= (int)sizeof work)
-                n = sizeof work - 1;
-            memcpy(work, line, n);
-            work[n] = '\0';
+            next = copy_line(line, work, sizeof work);
             if (*trim(work) == '[') {
                 in_section = is_section(work, section);
             } else if (in_section && (eq = strchr(work, '=')) != NULL) {
@@ -124,14 +131,7 @@ int WritePrivateProfileStringA(const char *section, const char *key, const char 
        a missing section is added at the end of the file. */
     for (line = buf; *line; line = next) {
         char work[4096], *eq;
-        size_t n;
-        next = strchr(line, '\n');
-        next = next ? next + 1 : line + strlen(line);
-        n = (size_t)(next - line);
-        if (n >= sizeof work)
-            n = sizeof work - 1;
-        memcpy(work, line, n);
-        work[n] = '\0';
+        next = copy_line(line, work, sizeof work);
         if (*trim(work) == '[') {
             if (in_section && !done && value)
                 sprintf(out + strlen(out), "%s=%s\n", key, value);
