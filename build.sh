@@ -30,4 +30,4 @@ done
 # Tests: VB tests for the VB parts, C# tests for the C# parts; the windows need a display.
 dotnet build -c Release --nologo -v q tests/cs/CsTests.csproj
 runner=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
-xvfb-run -a mono "$runner" tests/vb/bin/Release/net48/VbTests.dll tests/cs/bin/Release/net48/CsTests.dll -noshadow -parallel none
+MONO_IOMAP=all xvfb-run -a mono "$runner" tests/vb/bin/Release/net48/VbTests.dll tests/cs/bin/Release/net48/CsTests.dll -noshadow -parallel none

@@ -3,7 +3,7 @@
 // hands the work to SQLite through Mono.Data.Sqlite. The database file is the Data Source of the
 // Jet connection string; the rest of that string (provider, password) is not used. Jet SQL is
 // passed on as it is, except for dates: #date# literals, and quoted strings in the culture's
-// general date format, become 'yyyy-MM-dd HH:mm:ss', the form SQLite compares and reads back.
+// general or short date format, become 'yyyy-MM-dd HH:mm:ss', the form SQLite compares and reads back.
 using System;
 using System.Globalization;
 using System.IO;
@@ -117,7 +117,9 @@ namespace System.Data.OleDb
                 }
                 string inner = match.Value.Substring(1, match.Value.Length - 2).Replace("''", "'");
                 DateTimeFormatInfo format = CultureInfo.CurrentCulture.DateTimeFormat;
-                if (DateTime.TryParseExact(inner, format.GetAllDateTimePatterns('G'), format, DateTimeStyles.None, out date))
+                // VB's Format(date, "") leaves a midnight time out and gives the short date alone.
+                string[] patterns = format.GetAllDateTimePatterns('G').Concat(format.GetAllDateTimePatterns('d')).ToArray();
+                if (DateTime.TryParseExact(inner, patterns, format, DateTimeStyles.None, out date))
                 {
                     return Quote(date);
                 }

@@ -20,13 +20,13 @@ Public Class RetrieverTests
         StartRetriever()
 
         For Each Entry As String In {"261201,080000,01,L,0000,0000,LG,A,00000000,BB,user1,m1",
-                                     "261202,090000,02,L,0000,0000,IN,A,00000000,BB,user2,m2",
+                                     "261202,000000,02,L,0000,0000,IN,A,00000000,BB,user2,m2",
                                      "261203,100000,03,L,0000,0000,LO,A,00000000,BB,user1,m1"}
             Agent(Entry)
             Assert.False(File.Exists(WorkFile), "not answered OK: " & Entry)
         Next
 
-        Assert.Equal({"2026-12-01 08:00:00|LG|user1|m1", "2026-12-02 09:00:00|IN|user2|m2", "2026-12-03 10:00:00|LO|user1|m1"},
+        Assert.Equal({"2026-12-01 08:00:00|LG|user1|m1", "2026-12-02 00:00:00|IN|user2|m2", "2026-12-03 10:00:00|LO|user1|m1"},
                      Rows("SELECT YMDHMS, FF, UU, MM FROM AccessInfo ORDER BY YMDHMS"))
         Assert.Equal({"user1", "user2"}, Rows("SELECT UserName FROM UserInfo ORDER BY UserName"))
         Assert.Equal({"m1", "m2"}, Rows("SELECT MachineName FROM MachineInfo ORDER BY MachineName"))
