@@ -103,6 +103,9 @@ namespace System.Data.OleDb
 
         public static string Translate(string sql)
         {
+            DateTimeFormatInfo format = CultureInfo.CurrentCulture.DateTimeFormat;
+            // VB's Format(date, "") leaves a midnight time out and gives the short date alone.
+            string[] patterns = format.GetAllDateTimePatterns('G').Concat(format.GetAllDateTimePatterns('d')).ToArray();
             return Literal.Replace(sql, match =>
             {
                 DateTime date;
@@ -116,9 +119,6 @@ namespace System.Data.OleDb
                     return Quote(date);
                 }
                 string inner = match.Value.Substring(1, match.Value.Length - 2).Replace("''", "'");
-                DateTimeFormatInfo format = CultureInfo.CurrentCulture.DateTimeFormat;
-                // VB's Format(date, "") leaves a midnight time out and gives the short date alone.
-                string[] patterns = format.GetAllDateTimePatterns('G').Concat(format.GetAllDateTimePatterns('d')).ToArray();
                 if (DateTime.TryParseExact(inner, patterns, format, DateTimeStyles.None, out date))
                 {
                     return Quote(date);
