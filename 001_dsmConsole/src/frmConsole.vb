@@ -565,11 +565,12 @@ Partial Public Class frmConsole
 		Dim jSno, RdCnt As Integer
         Dim Rcnt As Integer
 
-        ' StopFlag is reset in every call, so after several calls it reflects only the last one.
+        ' StopFlag is reset by the first call of a listing, while no rows are held, so a cut in any
+        ' call of the listing is still warned of.
         Rcnt = 0
 
         'カウントスルーのスイッチオフ
-        StopFlag = False
+        If AccessInfoTblCount = 0 Then StopFlag = False
 
         'DBオープン
         If Not DBOpen(cn1, DBName, DBPath, SNo) Then

@@ -53,7 +53,8 @@ namespace dsmOldDataCleanUp
             string FileName;
             FileName = DBPath + @"\" + DBName + ".lck";
             // Retries every 30 ms with no limit until the open or close succeeds, so a process
-            // that keeps the lock file open blocks this call indefinitely.
+            // that keeps the lock file open blocks this call indefinitely. A missing folder or a
+            // refused access is not retried: the exception goes to the caller.
             while (true)
             {
                 try
@@ -72,7 +73,7 @@ namespace dsmOldDataCleanUp
                     }
                     break;
                 }
-                catch (Exception ex)
+                catch (Exception ex) when (!(ex is DirectoryNotFoundException || ex is UnauthorizedAccessException))
                 {
                     ProjectData.SetProjectError(ex);
                     Thread.Sleep(30);
@@ -321,11 +322,12 @@ namespace dsmOldDataCleanUp
                     }
                     dr = cmd.ExecuteReader();
                 }
-                // The result of Read is not checked, so reading past the last row still returns
-                // true and increments RecCnt.
-                dr.Read();
-                RecCnt = checked(RecCnt + 1);
-                functionReturnValue = true;
+                // Past the last row there is no row to read: false is returned and RecCnt kept.
+                if (dr.Read())
+                {
+                    RecCnt = checked(RecCnt + 1);
+                    functionReturnValue = true;
+                }
             }
             catch (Exception ex)
             {

@@ -92,7 +92,9 @@ namespace dsmOldDataCleanUp
                 // Cutoff date: with TimerMonth 12 on 2024-05-10 the cutoff is 2023-05-10 at the
                 // current time.
                 var dt = DateTime.Now.AddMonths(checked(0 - ServerData.TimerMonth));
-                work = "YMDHMS < #" + Strings.Format(dt, "") + "#";
+                // Jet reads a #date# literal month first (or year first) whatever the regional
+                // format, so the cutoff is written year first.
+                work = "YMDHMS < #" + dt.ToString("yyyy/MM/dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "#";
                 // TimerDay 0 means every day; otherwise 1 is Sunday through 7 is Saturday
                 // (DayOfWeek + 1).
                 if (!(ServerData.TimerDay == 0 | ServerData.TimerDay == checked((int)DateTime.Now.DayOfWeek + 1)))

@@ -41,7 +41,7 @@ Module RegAccess7
 
         Rslt = True
         Try
-            WritePrivateProfileString(ApName, KeyName, Param, Filename)
+            Rslt = WritePrivateProfileString(ApName, KeyName, Param, Filename) <> 0
         Catch ex As Exception
             Rslt = False
         End Try
@@ -119,7 +119,7 @@ Module RegAccess7
             Dim rule As System.Security.AccessControl.FileSystemAccessRule
             rule = New System.Security.AccessControl.FileSystemAccessRule( _
                 "Everyone", _
-                System.Security.AccessControl.FileSystemRights.FullControl, _
+                System.Security.AccessControl.FileSystemRights.Read Or System.Security.AccessControl.FileSystemRights.Write, _
                 System.Security.AccessControl.AccessControlType.Allow)
             file_sec.AddAccessRule(rule)
             myFileInfo.SetAccessControl(file_sec)
@@ -152,6 +152,7 @@ Module RegAccess7
         Dim rg As RegistryKey
 
         rg = Registry.CurrentUser.OpenSubKey(key, True)
+        If rg Is Nothing Then Return True
 
         rg.DeleteValue(nm, False)
         rg.DeleteSubKey(nm, False)

@@ -233,6 +233,7 @@ Module dsmAgent
             Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(WkPath)
                 MyReader.TextFieldType = FileIO.FieldType.Delimited
                 MyReader.SetDelimiters(",")
+                MyReader.HasFieldsEnclosedInQuotes = False     '書込みと同じく引用符なしで読む
 
                 While Not MyReader.EndOfData
                     Try
@@ -355,6 +356,7 @@ Module dsmAgent
             '日付、時刻が無い場合でもログを送ってきていたので、抑止
             If (SendArray(i).YMD <> "") And (SendArray(i).HMS <> "") Then
                 client = New TcpClient
+                client.ReceiveTimeout = 30000       '30秒応答が無いサーバは送信失敗とみなす
 
                 client.Connect(IP, PortNo)
                 nstrm = client.GetStream()
@@ -393,6 +395,8 @@ Module dsmAgent
         Catch BB2
             rtn = False
             '送信失敗（サーバに繋がらない等）の場合、アプリの終了コード
+        Finally
+            If Not (client Is Nothing) Then client.Close()
         End Try
         Return rtn
     End Function

@@ -16,7 +16,8 @@ Module MultiDBFunction
                 Else
                     FileClose(FileNum1)
                 End If
-            Catch ex As Exception
+            Catch ex As Exception When Not (TypeOf ex Is System.IO.DirectoryNotFoundException OrElse TypeOf ex Is UnauthorizedAccessException)
+                'only a lock held by another is waited for; a missing folder or a refused access fails the open
                 System.Threading.Thread.Sleep(30)
                 Continue Do
             End Try

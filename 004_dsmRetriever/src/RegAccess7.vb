@@ -23,7 +23,7 @@ Module RegAccess7
   Private Sub PutIni(ByVal ApName As String, ByVal KeyName As String, ByVal Param As String, ByVal Filename As String, ByRef Rslt As Boolean)
     Rslt = True
     Try
-      WritePrivateProfileString(ApName, KeyName, Param, Filename)
+      Rslt = WritePrivateProfileString(ApName, KeyName, Param, Filename) <> 0
     Catch ex As Exception
       Rslt = False
     End Try
@@ -82,7 +82,7 @@ Module RegAccess7
       'アクセス規則を作成する
       rule = New System.Security.AccessControl.FileSystemAccessRule( _
           "Everyone", _
-          System.Security.AccessControl.FileSystemRights.FullControl, _
+          System.Security.AccessControl.FileSystemRights.Read Or System.Security.AccessControl.FileSystemRights.Write, _
           System.Security.AccessControl.AccessControlType.Allow)
       'アクセス規則を追加する
       dirSecurity.AddAccessRule(rule)
@@ -113,6 +113,7 @@ Module RegAccess7
   Public Function DeleteRegX(ByRef key As String, ByRef nm As String) As Boolean
     Dim regkey As Microsoft.Win32.RegistryKey
     regkey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(key, True)
+    If (regkey Is Nothing) Then Return True
     regkey.DeleteValue(nm, False)
     regkey.DeleteSubKey(nm, False)
     Dim rt As Boolean = True

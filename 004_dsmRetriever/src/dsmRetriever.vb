@@ -92,7 +92,7 @@ Module dsmRetriever
                 Dim rT As System.Threading.Thread
                 rT = New System.Threading.Thread(AddressOf Receive)
                 rT.IsBackground = True
-                rT.Start()
+                rT.Start(mySock)
             End If
         Loop
 
@@ -100,9 +100,9 @@ Module dsmRetriever
     '------------------------------------------------------------
     'receive thread
     '------------------------------------------------------------
-    Private Sub Receive()
+    Private Sub Receive(ByVal Sock As Object)
         Dim endFlg As Boolean = False
-        Dim mStream As NetworkStream = New NetworkStream(mySock)
+        Dim mStream As NetworkStream = New NetworkStream(CType(Sock, Socket), True)
         Dim resHead As MemoryStream = New MemoryStream()
         Dim resBuff(4096) As Byte
         Dim sjEnc As Text.Encoding
@@ -118,11 +118,12 @@ Module dsmRetriever
                 Do
                     offset = mStream.Read(resBuff, 0, resBuff.Length)
                     If offset = 0 Then
-                        endFlg = True
+                        endFlg = (resHead.Length = 0)
                         Exit Do
                     End If
                     resHead.Write(resBuff, 0, offset)
-                Loop While mStream.DataAvailable
+                    'a record of fewer than 12 fields may still be on its way: wait up to a second for the rest
+                Loop While mStream.DataAvailable OrElse (Split(sjEnc.GetString(resHead.ToArray()), ",").Length < 12 AndAlso CType(Sock, Socket).Poll(1000000, SelectMode.SelectRead))
                 If endFlg = False Then
                     Dim Rbody As String
                     Dim rcode As String
@@ -134,8 +135,11 @@ Module dsmRetriever
                     'DB store
                     '------------------------------------------------------------
                     Receivemtx.WaitOne()
-                    DBStore(Rbody, rcode)
-                    Receivemtx.ReleaseMutex()
+                    Try
+                        DBStore(Rbody, rcode)
+                    Finally
+                        Receivemtx.ReleaseMutex()
+                    End Try
 
                     sendMsg = sjEnc.GetBytes(rcode)
                     mStream.Write(sendMsg, 0, sendMsg.Length)
@@ -202,6 +206,7 @@ Module dsmRetriever
         'DBOpen
         '------------------------------------------------------------
         If DBOpen1(cn, DBName, DBPath, "601", ErrNo) = False Then
+            Rcode = "NG"
             Exit Sub
         End If
         '------------------------------------------------------------
@@ -217,6 +222,7 @@ Module dsmRetriever
         End Try
         If RecordInsert(cn, Cmd, DR, DBName, "AccessInfo", SQL, Field, "602") = False Then
             DBClose1(cn, "603", ErrNo)
+            Rcode = "NG"
             Exit Sub
         End If
         '------------------------------------------------------------

@@ -45,7 +45,7 @@ namespace dsmStab
             Rslt = true;
             try
             {
-                WritePrivateProfileString(ref ApName, ref KeyName, ref Param, ref Filename);    // ファイル書き込み
+                Rslt = WritePrivateProfileString(ref ApName, ref KeyName, ref Param, ref Filename) != 0;    // ファイル書き込み
             }
             catch (System.Exception ex)
             {
@@ -95,7 +95,7 @@ namespace dsmStab
                 //現在のセキュリティを取得する
                 FileSecurity fSecurity = fileInfo.GetAccessControl();
                 //アクセスルールを作成する
-                FileSystemAccessRule rule = new FileSystemAccessRule("Everyone", FileSystemRights.FullControl, AccessControlType.Allow);
+                FileSystemAccessRule rule = new FileSystemAccessRule("Everyone", FileSystemRights.Read | FileSystemRights.Write, AccessControlType.Allow);
                 //アクセスルールを追加する
                 fSecurity.AddAccessRule(rule);
                 //変更したセキュリティを設定する
@@ -136,6 +136,8 @@ namespace dsmStab
             bool DeleteReg = false;
             RegistryKey hkn;
             hkn = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(key, true);
+            if (hkn == null)
+                return true;
             hkn.DeleteValue(nm, false);
             hkn.DeleteSubKey(nm, false);
             DeleteReg = true;

@@ -272,8 +272,9 @@ Module dsmWatcher
     End Sub
     ''' <summary>
     ''' Replays entries of TargetFilePath that are newer than the registry watermark, one agent run
-    ''' per entry. It does nothing when EndFlag is set or EndRequest is "1". Any exception ends the
-    ''' pass for all remaining lines, and the exception is swallowed.
+    ''' per entry. It does nothing when EndFlag is set or EndRequest is "1". A line whose date, time
+    ''' or sequence is not a number is passed over; any other exception ends the pass for all
+    ''' remaining lines, and the exception is swallowed. The copy is closed either way.
     ''' </summary>
     Public Sub FileContentsCheck()
         ProceedFlag = True
@@ -298,6 +299,7 @@ Module dsmWatcher
                 Dim LogCnt As Integer
                 Do Until EOF(FNo)
                     LogItem = 5
+                    LogCnt = 0
                     LogRecord = LineInput(FNo)
                     If LogRecord <> "" Then
                         LogAry = Split(LogRecord, ",")
@@ -353,9 +355,13 @@ Module dsmWatcher
                     '
                     '　既処理のデータ件数を確認
                     '
-                    CurrentDate = Integer.Parse(LogFmt.YMD)
-                    CurrentTime = Integer.Parse(LogFmt.HMS)
-                    CurrentSeqNo = Integer.Parse(LogFmt.QQ)
+                    Try
+                        CurrentDate = Integer.Parse(LogFmt.YMD)
+                        CurrentTime = Integer.Parse(LogFmt.HMS)
+                        CurrentSeqNo = Integer.Parse(LogFmt.QQ)
+                    Catch ex As Exception
+                        Continue Do
+                    End Try
                     ' The watermark is re-read from the registry for every line.
                     GetBaseTime()
                     NewLogFlag = False
@@ -393,8 +399,9 @@ Module dsmWatcher
                         End If
                     End If
                 Loop
-                FileClose(FNo)
             Catch ex As Exception
+            Finally
+                FileClose(FNo)
             End Try
         End If
         ProceedFlag = False

@@ -2,8 +2,9 @@
 // It keeps the names of System.Data.OleDb and JRO with only the members the programs call, and
 // hands the work to SQLite through Mono.Data.Sqlite. The database file is the Data Source of the
 // Jet connection string; the rest of that string (provider, password) is not used. Jet SQL is
-// passed on as it is, except for dates: #date# literals, and quoted strings in the culture's
-// general or short date format, become 'yyyy-MM-dd HH:mm:ss', the form SQLite compares and reads back.
+// passed on as it is, except for dates: #date# literals (read month first or year first, as Jet
+// reads them whatever the culture), and quoted strings in the culture's general or short date
+// format, become 'yyyy-MM-dd HH:mm:ss', the form SQLite compares and reads back.
 using System;
 using System.Globalization;
 using System.IO;
@@ -111,12 +112,7 @@ namespace System.Data.OleDb
                 DateTime date;
                 if (match.Groups[1].Success)
                 {
-                    string text = match.Groups[1].Value.Trim();
-                    if (!DateTime.TryParse(text, CultureInfo.CurrentCulture, DateTimeStyles.None, out date))
-                    {
-                        date = DateTime.Parse(text, CultureInfo.InvariantCulture);
-                    }
-                    return Quote(date);
+                    return Quote(DateTime.Parse(match.Groups[1].Value.Trim(), CultureInfo.InvariantCulture));
                 }
                 string inner = match.Value.Substring(1, match.Value.Length - 2).Replace("''", "'");
                 if (DateTime.TryParseExact(inner, patterns, format, DateTimeStyles.None, out date))

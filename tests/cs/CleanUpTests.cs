@@ -43,7 +43,11 @@ namespace CsTests
             SetReg(Server, "RegTimerDay", "0");
             int pages = int.Parse(Rows("PRAGMA page_count")[0]);
 
+            // A server with a day-first regional format: the cutoff stays the date it is.
+            string culture = Environment.GetEnvironmentVariable("LC_ALL");
+            Environment.SetEnvironmentVariable("LC_ALL", "en_GB.UTF-8");
             Start("dsmOldDataCleanUp").Dispose();
+            Environment.SetEnvironmentVariable("LC_ALL", culture);
 
             Assert.True(WaitFor(() => Rows("SELECT YMD FROM AccessInfo").SequenceEqual(new[] { recent }), 20), "the old rows stay");
             Assert.True(WaitFor(() => GetReg(Server, "CleanUpworking") == "0", 20));

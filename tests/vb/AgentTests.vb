@@ -25,7 +25,8 @@ Public Class AgentTests
     End Sub
 
     ''' <summary>
-    ''' A server on 127.0.0.1:49200 that keeps each entry it receives and answers it.
+    ''' A server on 127.0.0.1:49200 that keeps each entry it receives and answers it; with no
+    ''' answer it keeps the connection open and never answers.
     ''' </summary>
     Private Sub Serve(ByVal Answer As String)
         Listener = New TcpListener(IPAddress.Loopback, 49200)
@@ -39,6 +40,7 @@ Public Class AgentTests
                             SyncLock Received
                                 Received.Add(Text.Encoding.UTF8.GetString(Buffer, 0, Stream.Read(Buffer, 0, Buffer.Length)))
                             End SyncLock
+                            If Answer Is Nothing Then Thread.Sleep(Timeout.Infinite)
                             Dim Bytes() As Byte = Text.Encoding.UTF8.GetBytes(Answer)
                             Stream.Write(Bytes, 0, Bytes.Length)
                         End Using
@@ -83,9 +85,11 @@ Public Class AgentTests
         Assert.Equal("Offline", GetReg(Client, "Mode"))
     End Sub
 
-    <Fact>
-    Public Sub A2_AnAnswerOtherThanOKQueuesAsWhenTheServerIsAway()
-        Serve("NG")
+    <Theory>
+    <InlineData("NG")>
+    <InlineData(Nothing)>
+    Public Sub A2_AnAnswerOtherThanOKOrNoneQueuesAsWhenTheServerIsAway(ByVal Answer As String)
+        Serve(Answer)
 
         Agent(Entry1)
 

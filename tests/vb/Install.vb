@@ -154,7 +154,7 @@ Public Module Install
     ''' Sends one entry to the server as a plain TCP client, as dsmAgent does, and returns the answer.
     ''' </summary>
     Public Function Send(ByVal Entry As String, Optional ByVal Port As Integer = 49200) As String
-        Using Connection As New TcpClient("127.0.0.1", Port), Stream As NetworkStream = Connection.GetStream()
+        Using Connection As New TcpClient("127.0.0.1", Port) With {.ReceiveTimeout = 30000}, Stream As NetworkStream = Connection.GetStream()
             Dim Bytes() As Byte = Text.Encoding.UTF8.GetBytes(Entry)
             Stream.Write(Bytes, 0, Bytes.Length)
             Dim Answer(4096) As Byte

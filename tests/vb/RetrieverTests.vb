@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Net.Sockets
 Imports Xunit
 
 ''' <summary>
@@ -43,6 +44,54 @@ Public Class RetrieverTests
         Assert.Equal({New String("名"c, 16) & "|o'neil|m'1", "BB|o'neil|m'1"}, Rows("SELECT BB, UU, MM FROM AccessInfo ORDER BY QQ"))
         Assert.Equal({"o'neil"}, Rows("SELECT UserName FROM UserInfo"))
         Assert.Equal({"m'1"}, Rows("SELECT MachineName FROM MachineInfo"))
+    End Sub
+
+    <Fact>
+    Public Sub R1_ConnectionsCloseTogetherAreEachAnsweredAndClosed()
+        StartRetriever()
+        Dim Clients() As TcpClient = Enumerable.Range(0, 10).Select(
+            Function(i) New TcpClient("127.0.0.1", 49200) With {.ReceiveTimeout = 10000}).ToArray()
+
+        For i As Integer = 0 To 9
+            Dim Bytes() As Byte = Text.Encoding.UTF8.GetBytes("261216,1000" & i.ToString("00") & ",01,L,0000,0000,LG,A,00000000,BB,user1,m1")
+            Clients(i).GetStream().Write(Bytes, 0, Bytes.Length)
+        Next
+
+        For Each Connection As TcpClient In Clients
+            Dim Answer(4096) As Byte
+            Assert.Equal("OK", Text.Encoding.UTF8.GetString(Answer, 0, Connection.GetStream().Read(Answer, 0, Answer.Length)))
+            Assert.Equal(0, Connection.GetStream().Read(Answer, 0, Answer.Length))
+            Connection.Close()
+        Next
+        Assert.Equal(10, Rows("SELECT YMD FROM AccessInfo").Count)
+    End Sub
+
+    <Fact>
+    Public Sub R1_AnEntrySentInPiecesIsStoredWhole()
+        StartRetriever()
+
+        Using Connection As New TcpClient("127.0.0.1", 49200) With {.ReceiveTimeout = 10000}, Stream As NetworkStream = Connection.GetStream()
+            For Each Piece As String In {"261216,110000,05,L,0000,0000,", "LG,A,00000000,BB,user1,m1"}
+                Stream.Write(Text.Encoding.UTF8.GetBytes(Piece), 0, Piece.Length)
+                Threading.Thread.Sleep(300)
+            Next
+            Dim Answer(4096) As Byte
+            Assert.Equal("OK", Text.Encoding.UTF8.GetString(Answer, 0, Stream.Read(Answer, 0, Answer.Length)))
+        End Using
+
+        Assert.Equal({"LG|BB|user1|m1"}, Rows("SELECT FF, BB, UU, MM FROM AccessInfo"))
+    End Sub
+
+    <Fact>
+    Public Sub R1_AnEntryThatCannotBeStoredIsNotAnsweredOK()
+        StartRetriever()
+        Const Entry As String = "261216,110000,05,L,0000,0000,LG,A,00000000,BB,user1,m1"
+
+        File.Delete(DatabaseFile)
+        Assert.Equal("NG", Send(Entry))
+
+        Directory.Delete(Path.GetDirectoryName(DatabaseFile), True)
+        Assert.Equal("NG", Send(Entry))
     End Sub
 
     <Fact>

@@ -91,6 +91,20 @@ Public Class WatcherTests
     End Sub
 
     <Fact>
+    Public Sub W2_ABadOrEmptyLineIsPassedOverAndTheEntriesAfterItAreSent()
+        File.WriteAllText(LogFile, "")
+        StartWatcher(True)
+
+        File.AppendAllLines(LogFile, {"a line that is no entry",
+                                      LogLine(Tomorrow & "120000", "01", "L", "IN", "A1", "S1", "BB1", UserName) & ",a sixth field",
+                                      "",
+                                      LogLine(Tomorrow & "120001", "01", "L", "OT", "A2", "S2", "BB2", UserName)})
+
+        Assert.True(WaitFor(Function() Stored("L = 'L'").Count = 2, 30), "the entries after the bad lines did not come")
+        Assert.Equal({Tomorrow & "|120000|1|L|IN|A1|S1|BB1|" & UserName, Tomorrow & "|120001|1|L|OT|A2|S2|BB2|" & UserName}, Stored("L = 'L'"))
+    End Sub
+
+    <Fact>
     Public Sub W3_EndRequestRecordsTheUninstallAndEndsTheWatcher()
         StartWatcher(True)
 
