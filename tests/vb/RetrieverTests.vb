@@ -72,7 +72,8 @@ Public Class RetrieverTests
 
         Using Connection As New TcpClient("127.0.0.1", 49200) With {.ReceiveTimeout = 10000}, Stream As NetworkStream = Connection.GetStream()
             For Each Piece As String In {"261216,110000,05,L,0000,0000,", "LG,A,00000000,BB,user1,m1"}
-                Stream.Write(Text.Encoding.UTF8.GetBytes(Piece), 0, Piece.Length)
+                Dim Bytes() As Byte = Text.Encoding.UTF8.GetBytes(Piece)
+                Stream.Write(Bytes, 0, Bytes.Length)
                 Threading.Thread.Sleep(300)
             Next
             Dim Answer(4096) As Byte
