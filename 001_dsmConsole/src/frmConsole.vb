@@ -99,7 +99,7 @@ Partial Public Class frmConsole
 	''' it stores that period for the tab through TermSave.
 	''' </summary>
 	Private Sub btnReRead_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReRead.Click
-        Dim jSno, bbb, Wcnt As Integer
+        Dim jSno, EntryNo, Wcnt As Integer
 		Dim I_Sw As Boolean
 		Dim Sno As String
         Dim SQLWork As String = ""
@@ -154,12 +154,12 @@ Partial Public Class frmConsole
                         For Wcnt = 1 To jSno
                             If UserInfoCnt > 0 Then
 
-                                For bbb = 1 To UserInfoCnt
+                                For EntryNo = 1 To UserInfoCnt
                                     I_Sw = False
                                     ' Kinds 2 and 3 take only users whose SectionCode equals the
                                     ' current section's SectionID.
                                     If UserAssignKind >= 2 Then
-                                        If UserInfoTbl(bbb).SectionCode = SectionInfoTbl(Wcnt).SectionID Then
+                                        If UserInfoTbl(EntryNo).SectionCode = SectionInfoTbl(Wcnt).SectionID Then
                                             I_Sw = True
                                         End If
                                     Else
@@ -167,7 +167,7 @@ Partial Public Class frmConsole
                                     End If
 
                                     If I_Sw = True Then
-                                        SQLUser = UserInfoTbl(bbb).UserName
+                                        SQLUser = UserInfoTbl(EntryNo).UserName
                                         ' Users with an empty name are skipped rather than
                                         ' queried.
                                         If SQLUser <> "" Then
@@ -222,10 +222,10 @@ Partial Public Class frmConsole
                     If jSno > 0 Then
                         For Wcnt = 1 To jSno
                             If MachineInfoCnt > 0 Then
-                                For bbb = 1 To MachineInfoCnt
+                                For EntryNo = 1 To MachineInfoCnt
                                     I_Sw = False
                                     If MachineAssignKind >= 2 Then
-                                        If MachineInfoTbl(bbb).SectionCode = MSectionInfotbl(Wcnt).SectionID Then
+                                        If MachineInfoTbl(EntryNo).SectionCode = MSectionInfotbl(Wcnt).SectionID Then
                                             I_Sw = True
                                         End If
                                     Else
@@ -233,7 +233,7 @@ Partial Public Class frmConsole
                                     End If
 
                                     If I_Sw = True Then
-                                        SQLMachine = MachineInfoTbl(bbb).MachineName
+                                        SQLMachine = MachineInfoTbl(EntryNo).MachineName
                                         If SQLMachine <> "" Then
                                             'SQL作成
                                             Sno = "030"
@@ -329,10 +329,10 @@ Partial Public Class frmConsole
                         For Wcnt = 1 To jSno
                             If OPUserInfoCnt > 0 Then
 
-                                For bbb = 1 To OPUserInfoCnt
+                                For EntryNo = 1 To OPUserInfoCnt
                                     I_Sw = False
                                     If OPUserAssignKind >= 2 Then
-                                        If OPUserInfoTbl(bbb).SectionCode = OPSectionInfoTbl(Wcnt).SectionID Then
+                                        If OPUserInfoTbl(EntryNo).SectionCode = OPSectionInfoTbl(Wcnt).SectionID Then
                                             I_Sw = True
                                         End If
                                     Else
@@ -340,7 +340,7 @@ Partial Public Class frmConsole
                                     End If
 
                                     If I_Sw = True Then
-                                        SQLUser = OPUserInfoTbl(bbb).UserName
+                                        SQLUser = OPUserInfoTbl(EntryNo).UserName
                                         If SQLUser <> "" Then
                                             'SQL作成
                                             Sno = "040"
@@ -419,10 +419,10 @@ Partial Public Class frmConsole
                         For Wcnt = 1 To jSno
                             If OPMachineInfoCnt > 0 Then
 
-                                For bbb = 1 To OPMachineInfoCnt
+                                For EntryNo = 1 To OPMachineInfoCnt
                                     I_Sw = False
                                     If OPMachineAssignKind >= 2 Then
-                                        If OPMachineInfoTbl(bbb).SectionCode = OPMSectionInfoTbl(Wcnt).SectionID Then
+                                        If OPMachineInfoTbl(EntryNo).SectionCode = OPMSectionInfoTbl(Wcnt).SectionID Then
                                             I_Sw = True
                                         End If
                                     Else
@@ -430,7 +430,7 @@ Partial Public Class frmConsole
                                     End If
 
                                     If I_Sw = True Then
-                                        SQLMachine = OPMachineInfoTbl(bbb).MachineName
+                                        SQLMachine = OPMachineInfoTbl(EntryNo).MachineName
                                         If SQLMachine <> "" Then
                                             'SQL作成
                                             Sno = "050"
