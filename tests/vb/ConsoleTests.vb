@@ -100,14 +100,14 @@ Public Class ConsoleTests
     End Function
 
     <Fact>
-    Public Sub K1_OpensWithThePeriodEndingInThisMonth()
+    Public Sub OpensWithThePeriodEndingInThisMonth()
         Assert.Equal({Now.Year.ToString(), Now.Month.ToString(), Now.Year.ToString(), Now.Month.ToString()},
                      {Label("lbToY"), Label("lbToM"), Label("lbFromY"), Label("lbFromM")})
         Assert.Equal(0, Find(Of ComboBox)("CB1").SelectedIndex)
     End Sub
 
     <Fact>
-    Public Sub K2_ThePeriodComesFromCB1AndTheToButtons()
+    Public Sub ThePeriodComesFromCB1AndTheToButtons()
         Dim Expected() As Integer = {6, 8, 8, 8, 8, 8, 8, 8, 8, 8, 8, 9, 11, 12}
         For Period As Integer = 0 To 13
             Assert.Equal(Expected(Period), List(0, Period, "lbIchiran").Length)
@@ -138,7 +138,7 @@ Public Class ConsoleTests
     End Sub
 
     <Fact>
-    Public Sub K3_AllOperationsSortedByDateThenByUserOrMachine()
+    Public Sub AllOperationsSortedByDateThenByUserOrMachine()
         Assert.Equal({"user1 m1", "user2 m2", "user1 m2", "user2 m1", "user3 m3", "user3 m1"}, UsersAndMachines(List(0, 0, "lbIchiran")))
         Find(Of CheckBox)("chkIUS").Checked = True
         Assert.Equal({"user1 m1", "user1 m2", "user2 m2", "user2 m1", "user3 m3", "user3 m1"}, UsersAndMachines(List(0, 0, "lbIchiran")))
@@ -149,7 +149,7 @@ Public Class ConsoleTests
     End Sub
 
     <Fact>
-    Public Sub K3_AnsweringNoStopsTheListAtWarningCount()
+    Public Sub AnsweringNoStopsTheListAtWarningCount()
         Assert.Equal(2, Press("btnReRead", DialogResult.No, DialogResult.OK))
         Assert.Equal(5, Find(Of ListBox)("lbIchiran").Items.Count)
 
@@ -158,7 +158,7 @@ Public Class ConsoleTests
     End Sub
 
     <Fact>
-    Public Sub K6_ByOperation()
+    Public Sub ByOperation()
         Find(Of ComboBox)("CBOP").Text = "ログオン"
         Assert.Equal({"user1 m1"}, UsersAndMachines(List(3, 13, "lbOP")))
         Find(Of ComboBox)("CBOP").Text = "DriveSensor終了"
@@ -170,7 +170,7 @@ Public Class ConsoleTests
     End Sub
 
     <Fact>
-    Public Sub K6_AnOperationNotInTheListIsRefusedAndNothingRead()
+    Public Sub AnOperationNotInTheListIsRefusedAndNothingRead()
         Find(Of ComboBox)("CBOP").Text = "ログオン"
         List(3, 13, "lbOP")
         Find(Of ComboBox)("CBOP").Text = "unknown"
@@ -180,7 +180,7 @@ Public Class ConsoleTests
     End Sub
 
     <Fact>
-    Public Sub K9_LogonAndLogoffOnly()
+    Public Sub LogonAndLogoffOnly()
         Dim Lines() As String = List(6, 13, "lbLogin")
         Assert.Equal({"user1 m1", "user3 m3"}, UsersAndMachines(Lines))
         Assert.Contains("ログオン", Lines(0))
@@ -188,7 +188,7 @@ Public Class ConsoleTests
     End Sub
 
     <Fact>
-    Public Sub K10_ProgramStopsOnly()
+    Public Sub ProgramStopsOnly()
         Dim Lines() As String = List(7, 13, "lbP")
         Assert.Equal({"user2 m2", "user1 m1", "user2 m2", "user2 m1"}, UsersAndMachines(Lines))
         Assert.Equal({"稼動監視プログラム終了", "DriveSensor存在せず", "dsmWatcher終了", "DriveSensor終了"}, Lines.Select(Function(Line) Columns(Line)(4)))
@@ -224,7 +224,7 @@ Public Class ConsoleTests
     End Function
 
     <Fact>
-    Public Sub K4_ByDesignatedUsers()
+    Public Sub ByDesignatedUsers()
         Find(Of TabControl)("Tab").SelectedIndex = 1
         Press("ButtonUserAssign", Choose(1, "user1", "user3"))
         Assert.Equal({"- user3 m3", "- user1 m1", "- user3 m3", "- user1 m1", "- user1 m1", "- user1 m2", "- user3 m3", "- user3 m1"},
@@ -240,7 +240,7 @@ Public Class ConsoleTests
     End Sub
 
     <Fact>
-    Public Sub K5_ByDesignatedMachines()
+    Public Sub ByDesignatedMachines()
         Find(Of TabControl)("Tab").SelectedIndex = 2
         Press("ButtonMachineAssign", Choose(1, "m2"))
         Assert.Equal({"- user2 m2", "- user2 m2", "- user2 m2", "- user1 m2"}, Designated(2, "lbMIchiran"))
@@ -255,7 +255,7 @@ Public Class ConsoleTests
     End Sub
 
     <Fact>
-    Public Sub K7_ByDesignatedUsersAndOperation()
+    Public Sub ByDesignatedUsersAndOperation()
         Find(Of TabControl)("Tab").SelectedIndex = 4
         Find(Of ComboBox)("CBOPU").Text = "DriveSensor終了"
         Press("ButtonOPUserAssign", Choose(1, "user2"))
@@ -268,7 +268,7 @@ Public Class ConsoleTests
     End Sub
 
     <Fact>
-    Public Sub K8_ByDesignatedMachinesAndOperation()
+    Public Sub ByDesignatedMachinesAndOperation()
         Find(Of TabControl)("Tab").SelectedIndex = 5
         Find(Of ComboBox)("CBOPM").Text = "ログオフ"
         Press("ButtonOPMachineAssign", Choose(2, "開発部"))
@@ -281,7 +281,7 @@ Public Class ConsoleTests
     End Sub
 
     <Fact>
-    Public Sub K11_TheDesignationIsShownAndCancelKeepsIt()
+    Public Sub TheDesignationIsShownAndCancelKeepsIt()
         Find(Of TabControl)("Tab").SelectedIndex = 1
         Press("ButtonUserAssign", Choose(1, "user1", "user3"))
         Assert.Equal("指定種別<指定先>：個別指定<user1,user3>", Label("lblUserAssign"))
@@ -299,7 +299,7 @@ End Class
 ''' </summary>
 Public Class ConsoleProgramTests
     <Fact>
-    Public Sub K12_TheMenuAndTheButtonEndTheConsole()
+    Public Sub TheMenuAndTheButtonEndTheConsole()
         'ファイル(F) - 終了(X), then the 終了 button at the bottom left of the window
         For Each Steps As String() In {({"key --window {0} alt+f", "key --window {0} x"}), ({"mousemove --window {0} 70 443 click 1"})}
             Using Program As Process = Start("dsmConsole")
