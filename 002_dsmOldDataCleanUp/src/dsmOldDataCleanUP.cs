@@ -41,13 +41,13 @@ namespace dsmOldDataCleanUp
             while (true)
             {
                 regKey = @"Software\DriveSensorManagement\Server";
-                regName = "CleanUpEndRequerst";
+                regName = CleanUpData.RegCleanUpEndRequest;
                 // A stop request of "1" is reset to "0" before exit so the next start does not
                 // stop at once.
                 if (Operators.CompareString(RegAccess7.GetReg(ref regKey, ref regName), "1", false) == 0)
                 {
                     regKey = @"Software\DriveSensorManagement\Server";
-                    regName = "CleanUpEndRequerst";
+                    regName = CleanUpData.RegCleanUpEndRequest;
                     regValue = "0";
                     RegAccess7.SetReg(ref regKey, ref regName, ref regValue);
                     ProjectData.EndApp();
@@ -110,19 +110,19 @@ namespace dsmOldDataCleanUp
                         if (Operators.CompareString(ServerData.DBPath, "", false) != 0)
                         {
                             regKey = @"Software\DriveSensorManagement\Server";
-                            regName = "CleanUpEndRequerst";
+                            regName = CleanUpData.RegCleanUpEndRequest;
                             // Checks the stop request again just before starting work so it is not
                             // set after the working flag.
                             if (Operators.CompareString(RegAccess7.GetReg(ref regKey, ref regName), "1", false) == 0)
                             {
                                 regKey = @"Software\DriveSensorManagement\Server";
-                                regName = "CleanUpEndRequerst";
+                                regName = CleanUpData.RegCleanUpEndRequest;
                                 regValue = "0";
                                 RegAccess7.SetReg(ref regKey, ref regName, ref regValue);
                                 ProjectData.EndApp();
                             }
                             regKey = @"Software\DriveSensorManagement\Server";
-                            regName = "CleanUpworking";
+                            regName = CleanUpData.RegCleanUpworking;
                             // The working flag stays at 1 if any later step ends the process.
                             regValue = "1";
                             RegAccess7.SetReg(ref regKey, ref regName, ref regValue);
@@ -150,8 +150,7 @@ namespace dsmOldDataCleanUp
                                 }
                                 if (recCnt > 0)
                                 {
-                                    int loopTo = recCnt;
-                                    for (int i = 1; i <= loopTo; i++)
+                                    for (int i = 1; i <= recCnt; i++)
                                     {
                                         // 抽出レコード削除（繰り返し回数分）
                                         if (!DBFunctionDsmR.RecordDelete(ref DBFunctionDsmR.cn1, ref DBFunctionDsmR.cmd1, ref DBFunctionDsmR.dr1, ServerData.DBPath, "AccessInfo", work, "5"))
@@ -170,7 +169,7 @@ namespace dsmOldDataCleanUp
                             // DBを圧縮
                             CompactDB("6");
                             regKey = @"Software\DriveSensorManagement\Server";
-                            regName = "CleanUpworking";
+                            regName = CleanUpData.RegCleanUpworking;
                             regValue = "0";
                             RegAccess7.SetReg(ref regKey, ref regName, ref regValue);
                         }
