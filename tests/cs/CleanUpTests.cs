@@ -38,7 +38,7 @@ namespace CsTests
         }
 
         [Fact]
-        public void C1_AtItsHourOldRowsAreDeletedAndTheDatabaseCompacted()
+        public void AtItsHourOldRowsAreDeletedAndTheDatabaseCompacted()
         {
             SetReg(Server, "RegTimerDay", "0");
             int pages = int.Parse(Rows("PRAGMA page_count")[0]);
@@ -57,7 +57,7 @@ namespace CsTests
         }
 
         [Fact]
-        public void C1_OnAnotherWeekdayNothingIsDeleted()
+        public void OnAnotherWeekdayNothingIsDeleted()
         {
             SetReg(Server, "RegTimerDay", (((int)DateTime.Now.DayOfWeek + 1) % 7 + 1).ToString());
 
@@ -69,7 +69,7 @@ namespace CsTests
         }
 
         [Fact]
-        public void C2_CleanUpEndRequerstEndsItAndIsSetBack()
+        public void CleanUpEndRequerstEndsItAndIsSetBack()
         {
             SetReg(Server, "CleanUpEndRequerst", "1");
 
