@@ -219,7 +219,7 @@ Module dsmAgent
         Dim AA As Exception
         Dim WkWord As String
         Dim BB As Exception
-        Dim CC() As String
+        Dim Pieces() As String
 
         'ログファイルの取り出し
         If FileExistingFlag = False Then
@@ -289,34 +289,34 @@ Module dsmAgent
                     End Try
                     'ファイル書込み(未送信があったら上書き)
                     For j = i To SendArrayCnt
-                        ReDim CC(23)
+                        ReDim Pieces(23)
                         '今回失敗のログ出力
-                        CC(0) = SendArray(j).YMD
-                        CC(1) = ","
-                        CC(2) = SendArray(j).HMS
-                        CC(3) = ","
-                        CC(4) = SendArray(j).QQ
-                        CC(5) = ","
-                        CC(6) = SendArray(j).L
-                        CC(7) = ","
-                        CC(8) = SendArray(j).XXXX
-                        CC(9) = ","
-                        CC(10) = SendArray(j).N9999
-                        CC(11) = ","
-                        CC(12) = SendArray(j).FF
-                        CC(13) = ","
-                        CC(14) = SendArray(j).A
-                        CC(15) = ","
-                        CC(16) = SendArray(j).S88888888
-                        CC(17) = ","
-                        CC(18) = SendArray(j).BB
-                        CC(19) = ","
-                        CC(20) = SendArray(j).UU
-                        CC(21) = ","
-                        CC(22) = SendArray(j).MM
-                        CC(23) = vbCrLf
+                        Pieces(0) = SendArray(j).YMD
+                        Pieces(1) = ","
+                        Pieces(2) = SendArray(j).HMS
+                        Pieces(3) = ","
+                        Pieces(4) = SendArray(j).QQ
+                        Pieces(5) = ","
+                        Pieces(6) = SendArray(j).L
+                        Pieces(7) = ","
+                        Pieces(8) = SendArray(j).XXXX
+                        Pieces(9) = ","
+                        Pieces(10) = SendArray(j).N9999
+                        Pieces(11) = ","
+                        Pieces(12) = SendArray(j).FF
+                        Pieces(13) = ","
+                        Pieces(14) = SendArray(j).A
+                        Pieces(15) = ","
+                        Pieces(16) = SendArray(j).S88888888
+                        Pieces(17) = ","
+                        Pieces(18) = SendArray(j).BB
+                        Pieces(19) = ","
+                        Pieces(20) = SendArray(j).UU
+                        Pieces(21) = ","
+                        Pieces(22) = SendArray(j).MM
+                        Pieces(23) = vbCrLf
                         '残りログを書込み
-                        WkWord = String.Concat(CC)
+                        WkWord = String.Concat(Pieces)
                         My.Computer.FileSystem.WriteAllText(WkPath, WkWord, True)
                     Next
                     'レジストリのエラーフラグをセット
@@ -336,20 +336,20 @@ Module dsmAgent
 
     Private Function Send(ByVal i As Integer) As Boolean
         Dim rtn As Boolean = True
-        Dim AAA As String
+        Dim SendLine As String
         Dim enc As Encoding
         Dim istrm As MemoryStream
         Dim nstrm As NetworkStream
         Dim rsl As String
         Dim bufData As Byte()
-        Dim BB As Integer
+        Dim ReadSize As Integer
         Dim cbt1() As Byte
         Dim client As TcpClient
         Dim BB2 As Exception
 
         Try
 
-            AAA = SendArray(i).YMD & "," & SendArray(i).HMS & "," & SendArray(i).QQ & "," & SendArray(i).L & "," & SendArray(i).XXXX & "," & _
+            SendLine = SendArray(i).YMD & "," & SendArray(i).HMS & "," & SendArray(i).QQ & "," & SendArray(i).L & "," & SendArray(i).XXXX & "," & _
                                     SendArray(i).N9999 & "," & SendArray(i).FF & "," & SendArray(i).A & "," & _
                                     SendArray(i).S88888888 & "," & SendArray(i).BB & "," & SendArray(i).UU & "," & SendArray(i).MM
 
@@ -363,7 +363,7 @@ Module dsmAgent
 
                 '送信のためのデータ作成
                 enc = System.Text.Encoding.UTF8
-                cbt1 = enc.GetBytes(AAA)
+                cbt1 = enc.GetBytes(SendLine)
 
                 '送信
                 nstrm.Write(cbt1, 0, cbt1.Length)
@@ -373,13 +373,13 @@ Module dsmAgent
                 istrm = New MemoryStream
                 bufData = New Byte(4096) {}
                 Do
-                    BB = nstrm.Read(bufData, 0, bufData.Length)
-                    If BB = 0 Then
+                    ReadSize = nstrm.Read(bufData, 0, bufData.Length)
+                    If ReadSize = 0 Then
                         'サーバ接続（通信認証読込み）エラー（TCP/IP)とみなす
                         rtn = False
                         Exit Try
                     Else
-                        istrm.Write(bufData, 0, BB)
+                        istrm.Write(bufData, 0, ReadSize)
                     End If
                 Loop While (nstrm.DataAvailable = True)
                 rsl = enc.GetString(istrm.ToArray())
