@@ -52,7 +52,7 @@ Public Class AgentTests
     End Sub
 
     <Fact>
-    Public Sub A1_OnlineSendsQueuedEntriesThenTheNewOneAndClearsTheQueue()
+    Public Sub OnlineSendsQueuedEntriesThenTheNewOneAndClearsTheQueue()
         Serve("OK")
         File.WriteAllText(WorkFile, Entry1 & vbCrLf)
 
@@ -65,7 +65,7 @@ Public Class AgentTests
     End Sub
 
     <Fact>
-    Public Sub A1_ProgramStopEntriesLeaveTheWatermark()
+    Public Sub ProgramStopEntriesLeaveTheWatermark()
         Serve("OK")
         Agent(Entry1)
 
@@ -76,7 +76,7 @@ Public Class AgentTests
     End Sub
 
     <Fact>
-    Public Sub A2_WithNoServerTheEntryIsQueuedAndTheClientGoesOffline()
+    Public Sub WithNoServerTheEntryIsQueuedAndTheClientGoesOffline()
         Agent(Entry1)
 
         Assert.Equal(Entry1, File.ReadAllText(WorkFile).Trim(ChrW(&HFEFF), ChrW(13), ChrW(10)))
@@ -88,7 +88,7 @@ Public Class AgentTests
     <Theory>
     <InlineData("NG")>
     <InlineData(Nothing)>
-    Public Sub A2_AnAnswerOtherThanOKOrNoneQueuesAsWhenTheServerIsAway(ByVal Answer As String)
+    Public Sub AnAnswerOtherThanOKOrNoneQueuesAsWhenTheServerIsAway(ByVal Answer As String)
         Serve(Answer)
 
         Agent(Entry1)
@@ -99,7 +99,7 @@ Public Class AgentTests
     End Sub
 
     <Fact>
-    Public Sub A3_OfflineQueuesUntilIntvlMinutesAfterErrTimeThenSendsAll()
+    Public Sub OfflineQueuesUntilIntvlMinutesAfterErrTimeThenSendsAll()
         Serve("OK")
         SetReg(Client, "Mode", "Offline")
         SetReg(User, "ErrFlag", "1")
@@ -120,7 +120,7 @@ Public Class AgentTests
     <Theory>
     <InlineData("Local")>
     <InlineData("Unknown")>
-    Public Sub A4_LocalOrAnUnknownModeOnlyQueues(ByVal Mode As String)
+    Public Sub LocalOrAnUnknownModeOnlyQueues(ByVal Mode As String)
         Serve("OK")
         SetReg(Client, "Mode", Mode)
 
