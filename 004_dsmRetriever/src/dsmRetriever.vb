@@ -105,10 +105,10 @@ Module dsmRetriever
         Dim mStream As NetworkStream = New NetworkStream(CType(Sock, Socket), True)
         Dim resHead As MemoryStream = New MemoryStream()
         Dim resBuff(4096) As Byte
-        Dim sjEnc As Text.Encoding
-        Dim offset As Integer
+        Dim enc As Text.Encoding
+        Dim readSize As Integer
 
-        sjEnc = Text.Encoding.UTF8
+        enc = Text.Encoding.UTF8
         If EndFlag = False Then
             Receivemtx.WaitOne()
             ProceedFlag = True
@@ -116,20 +116,20 @@ Module dsmRetriever
             Receivemtx.ReleaseMutex()
             Try
                 Do
-                    offset = mStream.Read(resBuff, 0, resBuff.Length)
-                    If offset = 0 Then
+                    readSize = mStream.Read(resBuff, 0, resBuff.Length)
+                    If readSize = 0 Then
                         endFlg = (resHead.Length = 0)
                         Exit Do
                     End If
-                    resHead.Write(resBuff, 0, offset)
+                    resHead.Write(resBuff, 0, readSize)
                     'a record of fewer than 12 fields may still be on its way: wait up to a second for the rest
-                Loop While mStream.DataAvailable OrElse (Split(sjEnc.GetString(resHead.ToArray()), ",").Length < 12 AndAlso CType(Sock, Socket).Poll(1000000, SelectMode.SelectRead))
+                Loop While mStream.DataAvailable OrElse (Split(enc.GetString(resHead.ToArray()), ",").Length < 12 AndAlso CType(Sock, Socket).Poll(1000000, SelectMode.SelectRead))
                 If endFlg = False Then
                     Dim Rbody As String
                     Dim rcode As String
                     Dim sendMsg As Byte()
 
-                    Rbody = sjEnc.GetString(resHead.ToArray())
+                    Rbody = enc.GetString(resHead.ToArray())
                     rcode = "OK"
                     '------------------------------------------------------------
                     'DB store
@@ -141,7 +141,7 @@ Module dsmRetriever
                         Receivemtx.ReleaseMutex()
                     End Try
 
-                    sendMsg = sjEnc.GetBytes(rcode)
+                    sendMsg = enc.GetBytes(rcode)
                     mStream.Write(sendMsg, 0, sendMsg.Length)
                     mStream.Flush()
                 End If
@@ -163,11 +163,11 @@ Module dsmRetriever
     Private Sub DBStore(ByVal resMsg As String, ByRef Rcode As String)
         Dim strSplit() As String
         Dim cn As New OleDbConnection
-        Dim SQL As String
+        Dim Fields As String
         Dim ErrNo As Integer
         Dim Cmd As OleDbCommand
         Dim DR As OleDbDataReader
-        Dim Field As String
+        Dim Values As String
         Dim Value As String
         Dim RecCount As Integer
         Dim Where As String
@@ -212,15 +212,15 @@ Module dsmRetriever
         '------------------------------------------------------------
         'insert AccessInfo
         '------------------------------------------------------------
-        SQL = ""
-        Field = ""
+        Fields = ""
+        Values = ""
         Try
-            AccessInfoSQL(Wk, SQL, Field)
+            AccessInfoSQL(Wk, Fields, Values)
         Catch ex As Exception
             DBClose1(cn, "619", ErrNo)
             Exit Sub
         End Try
-        If RecordInsert(cn, Cmd, DR, DBName, "AccessInfo", SQL, Field, "602") = False Then
+        If RecordInsert(cn, Cmd, DR, DBName, "AccessInfo", Fields, Values, "602") = False Then
             DBClose1(cn, "603", ErrNo)
             Rcode = "NG"
             Exit Sub
@@ -239,10 +239,10 @@ Module dsmRetriever
             'insert UserInfo
             '------------------------------------------------------------
             If RecCount = 0 Then
-                SQL = ""
-                Field = ""
-                UserInfoSQL(Wk, SQL, Field)
-                If RecordInsert(cn, Cmd, DR, DBName, "UserInfo", SQL, Field, "606") = False Then
+                Fields = ""
+                Values = ""
+                UserInfoSQL(Wk, Fields, Values)
+                If RecordInsert(cn, Cmd, DR, DBName, "UserInfo", Fields, Values, "606") = False Then
                     DBClose1(cn, "607", ErrNo)
                     Exit Sub
                 End If
@@ -262,10 +262,10 @@ Module dsmRetriever
             'insert MachineInfo
             '------------------------------------------------------------
             If RecCount = 0 Then
-                SQL = ""
-                Field = ""
-                MachineInfoSQL(Wk, SQL, Field)
-                If RecordInsert(cn, Cmd, DR, DBName, "MachineInfo", SQL, Field, "610") = False Then
+                Fields = ""
+                Values = ""
+                MachineInfoSQL(Wk, Fields, Values)
+                If RecordInsert(cn, Cmd, DR, DBName, "MachineInfo", Fields, Values, "610") = False Then
                     DBClose1(cn, "611", ErrNo)
                     Exit Sub
                 End If
@@ -492,19 +492,19 @@ Module dsmRetriever
     Public Function ProcessAliveCheck(ByRef myName As String, ByVal ExeLength As Integer, ByRef ProcessID As Integer) As Boolean
 
         Dim SelfProcessList As Process()
-        Dim iii As Process
+        Dim proc As Process
 
         'Only the processes of that name: under Mono, reading the name of a process that ended after
         'GetProcesses throws, where GetProcessesByName passes over it.
         SelfProcessList = System.Diagnostics.Process.GetProcessesByName(Mid(myName, 1, ExeLength - 4))
         ProcessAliveCheck = False
-        For Each iii In SelfProcessList
-            If iii.ProcessName = Mid(myName, 1, ExeLength - 4) Then
-                ProcessID = iii.Id
+        For Each proc In SelfProcessList
+            If proc.ProcessName = Mid(myName, 1, ExeLength - 4) Then
+                ProcessID = proc.Id
                 ProcessAliveCheck = True
                 Exit Function
             End If
-        Next iii
+        Next proc
         Exit Function
 
     End Function
