@@ -17,7 +17,7 @@ Public Class RetrieverTests
     End Sub
 
     <Fact>
-    Public Sub R1_StoresEachEntryAndEachUserAndMachineOnce()
+    Public Sub StoresEachEntryAndEachUserAndMachineOnce()
         StartRetriever()
 
         For Each Entry As String In {"261201,080000,01,L,0000,0000,LG,A,00000000,BB,user1,m1",
@@ -34,7 +34,7 @@ Public Class RetrieverTests
     End Sub
 
     <Fact>
-    Public Sub R1_QuotesAreKeptAndNamesCutTo32ShiftJisBytes()
+    Public Sub QuotesAreKeptAndNamesCutTo32ShiftJisBytes()
         StartRetriever()
         Dim LongName As String = New String("名"c, 20)
 
@@ -47,7 +47,7 @@ Public Class RetrieverTests
     End Sub
 
     <Fact>
-    Public Sub R1_ConnectionsCloseTogetherAreEachAnsweredAndClosed()
+    Public Sub ConnectionsCloseTogetherAreEachAnsweredAndClosed()
         StartRetriever()
         Dim Clients() As TcpClient = Enumerable.Range(0, 10).Select(
             Function(i) New TcpClient("127.0.0.1", 49200) With {.ReceiveTimeout = 10000}).ToArray()
@@ -67,7 +67,7 @@ Public Class RetrieverTests
     End Sub
 
     <Fact>
-    Public Sub R1_AnEntrySentInPiecesIsStoredWhole()
+    Public Sub AnEntrySentInPiecesIsStoredWhole()
         StartRetriever()
 
         Using Connection As New TcpClient("127.0.0.1", 49200) With {.ReceiveTimeout = 10000}, Stream As NetworkStream = Connection.GetStream()
@@ -84,7 +84,7 @@ Public Class RetrieverTests
     End Sub
 
     <Fact>
-    Public Sub R1_AnEntryThatCannotBeStoredIsNotAnsweredOK()
+    Public Sub AnEntryThatCannotBeStoredIsNotAnsweredOK()
         StartRetriever()
         Const Entry As String = "261216,110000,05,L,0000,0000,LG,A,00000000,BB,user1,m1"
 
@@ -96,7 +96,7 @@ Public Class RetrieverTests
     End Sub
 
     <Fact>
-    Public Sub R2_AnEntryOfFewerThan12FieldsIsStoredWithEmptyFields()
+    Public Sub AnEntryOfFewerThan12FieldsIsStoredWithEmptyFields()
         StartRetriever()
 
         Assert.Equal("OK", Send("261216,110000,05,X"))
@@ -105,14 +105,14 @@ Public Class RetrieverTests
     End Sub
 
     <Fact>
-    Public Sub R3_TheCleanUpRunsBesideTheServer()
+    Public Sub TheCleanUpRunsBesideTheServer()
         StartRetriever()
 
         Assert.True(WaitFor(Function() Running("dsmOldDataCleanUp"), 10))
     End Sub
 
     <Fact>
-    Public Sub R4_EndRequestStopsTheCleanUpAndTheServer()
+    Public Sub EndRequestStopsTheCleanUpAndTheServer()
         StartRetriever()
         Assert.True(WaitFor(Function() Running("dsmOldDataCleanUp"), 10))
 
@@ -124,7 +124,7 @@ Public Class RetrieverTests
     End Sub
 
     <Fact>
-    Public Sub R5_ThePortComesFromPortNo()
+    Public Sub ThePortComesFromPortNo()
         SetReg(Server, "PortNo", "49321")
 
         StartRetriever(49321)
@@ -134,7 +134,7 @@ Public Class RetrieverTests
     End Sub
 
     <Fact>
-    Public Sub R5_APortNoOutOfRangeGives49200()
+    Public Sub APortNoOutOfRangeGives49200()
         SetReg(Server, "PortNo", "65536")
 
         StartRetriever(49200)
