@@ -121,8 +121,7 @@ namespace dsmStab
         // [ 削除 ]
         public static bool DeleteReg(ref string key, ref string nm)
         {
-            bool DeleteReg = false;
-            DeleteReg = true;
+            bool DeleteReg = true;
             if (Operators.CompareString(GetReg(ref key, ref nm), "", false) != 0)
             {
                 string data = "";

@@ -258,15 +258,13 @@ namespace dsmStab
 
         public static bool ProcessAliveCheck(ref string myName, int ExeLength, ref int ProcessID)
         {
-            System.Diagnostics.Process element;
             bool stat;
             // Only the processes of that name: under Mono, reading the name of a process that ended
             // after GetProcesses throws, where GetProcessesByName passes over it.
-            Process[] LocalByNameUbound = Process.GetProcessesByName(Strings.Mid(myName, 1, (ExeLength - 4)));
+            Process[] processes = Process.GetProcessesByName(Strings.Mid(myName, 1, (ExeLength - 4)));
             stat = false;
-            foreach (Process currentElement in LocalByNameUbound)
+            foreach (Process element in processes)
             {
-                element = currentElement;
                 if (Operators.CompareString(element.ProcessName, Strings.Mid(myName, 1, (ExeLength - 4)), false) == 0)
                 {
                     ProcessID = element.Id;
