@@ -30,7 +30,7 @@ namespace CsTests
         }
 
         [Fact]
-        public void S1_AStoppedWatcherIsRecordedAndStartedAgainWithoutTheReplay()
+        public void AStoppedWatcherIsRecordedAndStartedAgainWithoutTheReplay()
         {
             SetReg(Client, "Urgency", "Urgency");
             Process watcher = Start("dsmWatcher");
@@ -47,7 +47,7 @@ namespace CsTests
         }
 
         [Fact]
-        public void S2_EndRequestStabEndsItAndIsSetBack()
+        public void EndRequestStabEndsItAndIsSetBack()
         {
             SetReg(Client, "EndRequestStab", "1");
 
@@ -59,7 +59,7 @@ namespace CsTests
         }
 
         [Fact]
-        public void S2_UnderEndRequestAStoppedWatcherIsNeitherRecordedNorStarted()
+        public void UnderEndRequestAStoppedWatcherIsNeitherRecordedNorStarted()
         {
             SetReg(Client, "EndRequest", "1");
 
