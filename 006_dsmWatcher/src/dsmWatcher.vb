@@ -549,14 +549,14 @@ err1:
             bufStr = .GetString(bufBt)
             rtnLen = System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(bufStr) - Start + 1
             If Asc(Right(bufStr, 1)) = &H0 Then
-                Return CStr(bufStr.Substring(0, bufStr.Length - 1))
+                Return bufStr.Substring(0, bufStr.Length - 1)
             Else
                 ' When re-encoding gives one byte more than asked, a double-byte character was
                 ' split, so the last character is dropped.
                 If Length = rtnLen - 1 Then
-                    Return CStr(bufStr.Substring(0, bufStr.Length - 1))
+                    Return bufStr.Substring(0, bufStr.Length - 1)
                 Else
-                    Return CStr(bufStr)
+                    Return bufStr
                 End If
             End If
         End With
