@@ -42,7 +42,7 @@ Public Class WatcherTests
     End Sub
 
     <Fact>
-    Public Sub W1_AtStartAMissingSensorIsRecordedAndOnlyEntriesAfterTheWatermarkAreReplayed()
+    Public Sub AtStartAMissingSensorIsRecordedAndOnlyEntriesAfterTheWatermarkAreReplayed()
         SetReg(User, "BaseDate", "261216")
         SetReg(User, "BaseTime", "100000")
         SetReg(User, "BaseSeqNo", "05")
@@ -61,7 +61,7 @@ Public Class WatcherTests
     End Sub
 
     <Fact>
-    Public Sub W2_EachNewEntryIsSentOnceCutAndFoldedAndFromLogoffOnHeldForTheNextStart()
+    Public Sub EachNewEntryIsSentOnceCutAndFoldedAndFromLogoffOnHeldForTheNextStart()
         Dim LongText As String = New String("名"c, 20)
         File.WriteAllText(LogFile, "")
         StartWatcher(True)
@@ -91,7 +91,7 @@ Public Class WatcherTests
     End Sub
 
     <Fact>
-    Public Sub W2_ABadOrEmptyLineIsPassedOverAndTheEntriesAfterItAreSent()
+    Public Sub ABadOrEmptyLineIsPassedOverAndTheEntriesAfterItAreSent()
         File.WriteAllText(LogFile, "")
         StartWatcher(True)
 
@@ -105,7 +105,7 @@ Public Class WatcherTests
     End Sub
 
     <Fact>
-    Public Sub W3_EndRequestRecordsTheUninstallAndEndsTheWatcher()
+    Public Sub EndRequestRecordsTheUninstallAndEndsTheWatcher()
         StartWatcher(True)
 
         SetReg(Client, "EndRequest", "1")
@@ -116,7 +116,7 @@ Public Class WatcherTests
     End Sub
 
     <Fact>
-    Public Sub W4_AStoppedSensorIsRecordedAndStartedAgain()
+    Public Sub AStoppedSensorIsRecordedAndStartedAgain()
         SetReg(Client, "DriveSensorPath", Path.Combine(Folder, "DriveSensor.exe"))
         Dim Sensor As Process = Start("DriveSensor")
         StartWatcher(True)
@@ -129,7 +129,7 @@ Public Class WatcherTests
     End Sub
 
     <Fact>
-    Public Sub W5_AStoppedStabIsRecordedAndStartedAgain()
+    Public Sub AStoppedStabIsRecordedAndStartedAgain()
         StartWatcher(True)
         Dim Stab As Process = Process.GetProcessesByName("dsmStab")(0)
 
